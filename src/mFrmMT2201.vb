@@ -190,6 +190,8 @@ Public Class mFrmMT2201
     End Sub
 
     Private Sub FrmMT2201_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Mono raises Shown even when Load has closed the form.
+        If Me.IsDisposed Then Exit Sub
 
         ' Wires the range dialog's events to this form. The dialog is the working screen, and this
         ' form closes when the dialog returns.
@@ -349,7 +351,10 @@ Public Class mFrmMT2201
             ' Blocks until the range dialog closes; the program then ends by closing this form.
             .ShowDialog()
 
-            Me.Close()
+            ' Under Mono a disabled form ignores Close, and a Close inside Shown does not end
+            ' Application.Run, so the close is queued, with the form enabled, to run after Shown.
+            Me.Enabled = True
+            Me.BeginInvoke(New MethodInvoker(AddressOf Close))
         End With
 
     End Sub
@@ -394,6 +399,8 @@ Public Class mFrmMT2201
                     End If
                 End With
                 sr.Close()
+                ' Under Mono a disabled form ignores Close.
+                Me.Enabled = True
                 Me.Close()
             End Try
         Else
@@ -1768,8 +1775,6 @@ SKIP:
                     If fnc実行条件チェック() Then
                         If Fncデータ取得実行() Then
                             subＣＳＶ書出処理()
-                            .CntFP.mcntFPstrMsg = ""
-                            .CntFP.cntsubFP_Disp(5)
                         End If
 
                     End If

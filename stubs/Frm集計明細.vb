@@ -134,10 +134,9 @@ Namespace Frm集計明細
             Return strSQL
         End Function
 
-        ''' <summary>Runs the SQL into gudtOutTable_1 and closes.</summary>
-        Protected Overrides Sub OnShown(e As EventArgs)
-            MyBase.OnShown(e)
-            gudtOutTable_1.Clear()
+        ''' <summary>Runs the SQL into gudtOutTable_1 and closes as soon as the dialog is up.</summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            MyBase.OnLoad(e)
             Using cmd As NpgsqlCommand = gcnnMate.Inner.CreateCommand()
                 cmd.CommandText = FncSQL(cmd)
                 gudtOutTable_1 = New DataTable
@@ -145,7 +144,7 @@ Namespace Frm集計明細
                     adp.Fill(gudtOutTable_1)
                 End Using
             End Using
-            Close()
+            BeginInvoke(New MethodInvoker(AddressOf Close))
         End Sub
 
     End Class
