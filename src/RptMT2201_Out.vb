@@ -118,6 +118,20 @@ Partial Public Class RptMT2201_Out
 
         intColum = 0
 
+        ' The store key comes from text already on the group header and footer controls, not
+        ' from the row being fetched. GrpFTENPO_Format later uses this key to look up the
+        ' store total. In Visual Basic an empty string equals Nothing, so a blank code, as on
+        ' the store-total group, gives 99999. It is taken before the end of the data too, so
+        ' that the last group's footer gets its own store.
+        If txtTENPO_CD.Text = Nothing Then
+            mintTenpo = 99999
+        Else
+            ' Checking txtTENPO_CD but converting lblH_TENPO_CD works only because FetchData
+            ' always gives H_TENPO_CD and TENPO_CD the same value. The label text must then be
+            ' digits only, or CType throws.
+            mintTenpo = CType(lblH_TENPO_CD.Text, Integer)
+        End If
+
         ' Ends once every row has been bound. With an empty gdtbMain the report ends on the first
         ' call.
         If Me.mintI > Me.mintDitailMax - 1 Then
@@ -133,19 +147,6 @@ Partial Public Class RptMT2201_Out
             'keyItem
 
             Me.Fields("TENPO_KEY").Value = Format(.Item("TENPO"), "####0")
-
-            ' The store key comes from text already on the group header and footer controls, not
-            ' from the row being fetched. GrpFTENPO_Format later uses this key to look up the
-            ' store total. In Visual Basic an empty string equals Nothing, so a blank code, as on
-            ' the store-total group, gives 99999.
-            If txtTENPO_CD.Text = Nothing Then
-                mintTenpo = 99999
-            Else
-                ' Checking txtTENPO_CD but converting lblH_TENPO_CD works only because FetchData
-                ' always gives H_TENPO_CD and TENPO_CD the same value. The label text must then be
-                ' digits only, or CType throws.
-                mintTenpo = CType(lblH_TENPO_CD.Text, Integer)
-            End If
 
             ' 99999 marks the store-total row: both codes stay blank and "店舗合計" is printed as the
             ' name.

@@ -19,17 +19,24 @@ Public Class Run
     Private Shared ReadOnly ShippedFile As String = Path.Combine(BinDir, "INI", "Common.shipped.xml")
     Private Shared ReadOnly Shift_JIS As Encoding = Encoding.GetEncoding("Shift_JIS")
 
-    ''' <summary>Runs the program with the script; fails the test with what the script threw.</summary>
+    ''' <summary>
+    ''' Runs the program with the script; fails the test with what the script threw. The domain is
+    ''' not unloaded: under Mono, unloading has crashed later domains.
+    ''' </summary>
     Public Shared Sub Program(ByVal script As CrossAppDomainDelegate, Optional ByVal intSeconds As Integer = 120)
         Dim dom As AppDomain = AppDomain.CreateDomain("MT2201", Nothing, New AppDomainSetup With {.ApplicationBase = BinDir})
         dom.SetData("script", script)
         dom.DoCallBack(AddressOf StartScript)
-        Dim thr As New Thread(Sub() dom.ExecuteAssembly(Path.Combine(BinDir, "MT2201.exe")))
+        Dim thr As New Thread(Sub()
+                                  Try
+                                      dom.ExecuteAssembly(Path.Combine(BinDir, "MT2201.exe"))
+                                  Catch ex As AppDomainUnloadedException
+                                  End Try
+                              End Sub)
         thr.SetApartmentState(ApartmentState.STA)
         thr.Start()
         Dim blnEnded As Boolean = thr.Join(intSeconds * 1000)
         Dim strError As String = CStr(dom.GetData("error"))
-        If blnEnded Then AppDomain.Unload(dom)
         Assert.True(strError Is Nothing, strError)
         Assert.True(blnEnded, "the program did not end")
     End Sub
@@ -42,7 +49,10 @@ Public Class Run
                                   Catch ex As Exception
                                       AppDomain.CurrentDomain.SetData("error", ex.ToString)
                                       For Each frm As Form In OpenForms()
-                                          frm.BeginInvoke(New MethodInvoker(AddressOf frm.Close))
+                                          Try
+                                              frm.BeginInvoke(New MethodInvoker(AddressOf frm.Close))
+                                          Catch ex2 As InvalidOperationException
+                                          End Try
                                       Next
                                   End Try
                               End Sub) With {.IsBackground = True}
@@ -60,8 +70,11 @@ Public Class Run
             For Each frm As Form In OpenForms()
                 If frm.Visible AndAlso frm.IsHandleCreated AndAlso fnc(frm) Then
                     Thread.Sleep(300)
-                    frm.Invoke(New MethodInvoker(Sub() Application.DoEvents()))
-                    Return frm
+                    Try
+                        frm.Invoke(New MethodInvoker(Sub() Application.DoEvents()))
+                        Return frm
+                    Catch ex As InvalidOperationException
+                    End Try
                 End If
             Next
             If Now > dtEnd Then Throw New TimeoutException("no form: " & strWhat)
@@ -78,11 +91,11 @@ Public Class Run
         Return WaitForm(Of Frmプリント範囲.mFrmプリント範囲)()
     End Function
 
-    Public Shared Function Ui(Of T)(ByVal frm As Form, ByVal fnc As Func(Of T)) As T
+    Public Shared Function Ui(Of T)(ByVal frm As Control, ByVal fnc As Func(Of T)) As T
         Return DirectCast(frm.Invoke(fnc), T)
     End Function
 
-    Public Shared Sub Ui(ByVal frm As Form, ByVal act As Action)
+    Public Shared Sub Ui(ByVal frm As Control, ByVal act As Action)
         frm.Invoke(act)
     End Sub
 
@@ -101,6 +114,7 @@ Public Class Run
         Dim frm As Form = WaitForm(Function(f) f.GetType.Name = "MessageBoxForm", "message box", intSeconds)
         Dim strText As String = CStr(frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm))
         Ui(frm, Sub() frm.DialogResult = DialogResult.OK)
+        WaitClosed(frm)
         Return strText
     End Function
 
@@ -118,8 +132,15 @@ Public Class Run
                         buttons.Find(Function(b) b.Text = "Save").PerformClick()
                     End If
                 End Sub)
+        WaitClosed(frm)
         Return strTitle
     End Function
+
+    Private Shared Sub WaitClosed(ByVal frm As Form)
+        Do While frm.Visible AndAlso Not frm.IsDisposed
+            Thread.Sleep(100)
+        Loop
+    End Sub
 
     Private Shared Sub FindControls(ByVal ctl As Control, ByVal buttons As List(Of Button), ByVal boxes As List(Of ComboBox))
         For Each c As Control In ctl.Controls
@@ -129,13 +150,13 @@ Public Class Run
         Next
     End Sub
 
-    ''' <summary>The file name the open save dialog offers (its folder and name).</summary>
+    ''' <summary>The title of the open save dialog and the texts of its boxes.</summary>
     Public Shared Function SaveDialogOffer() As String
         Dim frm As Form = WaitForm(Function(f) f.GetType.Name = "DialogForm", "file dialog")
         Return Ui(frm, Function()
                            Dim buttons As New List(Of Button), boxes As New List(Of ComboBox)
                            FindControls(frm, buttons, boxes)
-                           Return String.Join("|", boxes.ConvertAll(Function(c) c.Text))
+                           Return frm.Text & "|" & String.Join("|", boxes.ConvertAll(Function(c) c.Text))
                        End Function)
     End Function
 
@@ -164,7 +185,9 @@ Public Class Run
     End Function
 
     ''' <summary>Writes the screen definition: the program's defaults with the changes.</summary>
-    Public Shared Sub ScreenDefinition(Optional ByVal act As Action(Of MT2201.mFrmMT2201.XmlData) = Nothing)
+    Public Delegate Sub EditScreen(ByRef xml As MT2201.mFrmMT2201.XmlData)
+
+    Public Shared Sub ScreenDefinition(Optional ByVal act As EditScreen = Nothing)
         If File.Exists(ScreenFile) Then File.Delete(ScreenFile)
         If act Is Nothing Then Exit Sub
         Program(Sub() Key(Screen(), 1))
@@ -199,11 +222,15 @@ Public Class Run
         End Using
     End Sub
 
-    ''' <summary>Replaces the test year's sales (2031) with the given lines: YMD, TENPO, CLASS, KOSU, URKEI.</summary>
+    ''' <summary>
+    ''' Replaces the test years' sales (2030–2031) with the given lines: YMD, TENPO, CLASS, KOSU,
+    ''' URKEI and optionally BUMON and KISETU; HINBAN is "HB" and the class.
+    ''' </summary>
     Public Shared Sub Sales(ByVal ParamArray lines()() As Integer)
         Sql("DELETE FROM URTZM WHERE YMD BETWEEN 20300101 AND 20311231")
         For Each l As Integer() In lines
-            Sql("INSERT INTO URTZM (YMD, TENPO, CLASS, KOSU, URKEI) VALUES (@p0, @p1, @p2, @p3, @p4)", l(0), l(1), l(2), l(3), l(4))
+            Sql("INSERT INTO URTZM (YMD, TENPO, CLASS, KOSU, URKEI, BUMON, KISETU, HINBAN) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, 'HB' || @p2)",
+                l(0), l(1), l(2), l(3), l(4), If(l.Length > 5, l(5), 0), If(l.Length > 6, l(6), 0))
         Next
     End Sub
 
