@@ -164,6 +164,8 @@ Public Class mFrmMT2201
         mstrCommand = Command()
 
         subXml_画面定義_Read()
+        ' A screen definition that could not be read has closed the form.
+        If Me.IsDisposed Then Exit Sub
 
         ' Cleared first, so that only the company key is set on element 0 when fncシステム_get runs.
         gobjSystm.subシステム_Clear_All()

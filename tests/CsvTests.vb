@@ -60,6 +60,20 @@ Public Class CsvTests
     End Sub
 
     <Fact>
+    Public Sub OutsideAllStoreMode_TheStoreBoxHoldsThatStore_AndOnlyItIsSummed()
+        Run.Settings(Sub(x) x.Xml処理店舗 = "2")
+        Run.Program(AddressOf OneStoreScript)
+    End Sub
+
+    Private Shared Sub OneStoreScript()
+        Dim scr = Run.Screen()
+        Assert.Equal("2-2 False True False", Run.Ui(scr, Function() scr.txt店舗From.Text & "-" & scr.txt店舗To.Text & " " & scr.txt店舗From.Enabled & " " & scr.chk1_1.Checked & " " & scr.chk1_2.Checked))
+        Run.SetDate(scr, Day)
+        Assert.Equal({Lines(1)}, Run.Csv(scr).Skip(2).ToArray)
+        Run.Key(scr, 1)
+    End Sub
+
+    <Fact>
     Public Sub CancellingTheDialog_ShowsMessage21_AndWritesNothing()
         Run.Program(AddressOf CancelScript)
     End Sub
