@@ -38,7 +38,6 @@ Namespace Frm集計明細
         Public gPara基本(30) As 基本項目
         Public gPara明細(12) As 明細項目
         Public gPara取得(60) As 取得項目
-        Public gParaソート(5) As ソート項目
         Public gParaヒント(10) As ヒント項目
         Public gintDataTableNo As Integer
         Public gintBaraType As Integer
@@ -66,7 +65,7 @@ Namespace Frm集計明細
 
         ''' <summary>Clears every parameter: no filter, no item grouped, no free set.</summary>
         Public Sub subPara_new()
-            ReDim gPara基本(30), gPara明細(12), gPara取得(60), gParaソート(5), gParaヒント(10)
+            ReDim gPara基本(30), gPara明細(12), gPara取得(60), gParaヒント(10)
             For i As Integer = 0 To gPara基本.Length - 1
                 gPara基本(i).intGroup = -1
             Next
