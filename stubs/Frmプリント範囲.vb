@@ -209,8 +209,8 @@ Namespace Frmプリント範囲
         Protected Overrides Sub OnLoad(e As EventArgs)
             Dim int処理店舗 As Integer = CInt(gobjCommDB.Xml初期設定.Xml処理店舗)
             glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-            gdtbTenpo = FncMaster("TENPO")
-            gdtbClass = FncMaster("CLASS")
+            gdtbTenpo = FncMaster(mcnnMate, "TENPO", CInt(gobjCommDB.Xml初期設定.Xml会社))
+            gdtbClass = FncMaster(mcnnMate, "CLASS", CInt(gobjCommDB.Xml初期設定.Xml会社))
             For i As Integer = 1 To 23
                 sub項目配置(i)
             Next
@@ -237,8 +237,8 @@ Namespace Frmプリント範囲
         End Sub
 
         ''' <summary>The company's rows of a master (code, NM), keyed on the code.</summary>
-        Private Function FncMaster(ByVal strTable As String) As DataTable
-            Dim dtb As DataTable = mcnnMate.Query("SELECT " & strTable & ", NM FROM " & strTable & " WHERE KAISYA = @p0 ORDER BY 1", CInt(gobjCommDB.Xml初期設定.Xml会社))
+        Friend Shared Function FncMaster(ByVal cnn As OracleClient.OracleConnection, ByVal strTable As String, ByVal intKaisya As Integer) As DataTable
+            Dim dtb As DataTable = cnn.Query("SELECT " & strTable & ", NM FROM " & strTable & " WHERE KAISYA = @p0 ORDER BY 1", intKaisya)
             dtb.PrimaryKey = New DataColumn() {dtb.Columns(0)}
             Return dtb
         End Function
@@ -452,7 +452,7 @@ Namespace Frmプリント範囲
         ''' <summary>Lists the master the first time, then shows the ticks; OK keeps the new ticks.</summary>
         Public Sub Sub選択(ByVal cnn As OracleClient.OracleConnection, ByVal intKaisya As Integer)
             If mintCd.Length = 0 Then
-                Dim dtb As DataTable = cnn.Query("SELECT " & mstrTable & ", NM FROM " & mstrTable & " WHERE KAISYA = @p0 ORDER BY 1", intKaisya)
+                Dim dtb As DataTable = mFrmプリント範囲.FncMaster(cnn, mstrTable, intKaisya)
                 ReDim mintCd(dtb.Rows.Count - 1), mblnSel(dtb.Rows.Count - 1)
                 For i As Integer = 0 To dtb.Rows.Count - 1
                     mintCd(i) = CInt(dtb.Rows(i)(0))

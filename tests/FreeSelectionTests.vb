@@ -61,12 +61,9 @@ Public Class FreeSelectionTests
         Assert.False(Run.Ui(scr, Function() Application.OpenForms.OfType(Of Frmプリント範囲.mFrm季節選択).Any(Function(f) f.Visible)))
         Assert.Equal({"1,本店,10,紳士服,2,1000,100.00,0.00,5,4000,100.00,0.00,5,4000,100.00,0.00,",
                       ",店舗合計,10,紳士服,2,1000,100.00,0.00,5,4000,100.00,0.00,5,4000,100.00,0.00,"}, Run.Csv(scr).Skip(2).ToArray)
-        Run.Key(scr, 5)
-        Dim frm = Run.WaitForm(Of MT2201.mFrmRptPrint)()
-        Dim vwr = frm.Controls.OfType(Of DataDynamics.ActiveReports.Viewer.Viewer).Single
-        Threading.Thread.Sleep(2000)
+        Dim vwr = ReportTests.Preview(scr)
         Assert.Contains("|自由選択|", Run.Ui(vwr, Function() vwr.Document.Lines(0)(1)))
-        Run.Ui(frm, Sub() frm.Close())
+        Run.Ui(vwr, Sub() vwr.FindForm.Close())
         Run.Message(scr)
         Run.Key(scr, 1)
     End Sub

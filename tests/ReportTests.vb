@@ -14,7 +14,7 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>Opens the preview with F5 and returns it once its pages are there.</summary>
-    Private Shared Function Preview(ByVal scr As Frmプリント範囲.mFrmプリント範囲) As Viewer.Viewer
+    Friend Shared Function Preview(ByVal scr As Frmプリント範囲.mFrmプリント範囲) As Viewer.Viewer
         Run.Key(scr, 5)
         Dim frm = Run.WaitForm(Of MT2201.mFrmRptPrint)()
         Dim vwr = frm.Controls.OfType(Of Viewer.Viewer).Single
