@@ -3,6 +3,8 @@
 # CUPS with Debian's cups-pdf gives a real queue named PDF, made the default. A job printed there
 # lands as a PDF file in the printing user's ~/PDF (root: /root/PDF).
 set -e
+# CUPS answers in the caller's language; its answers are read here in the C locale.
+export LC_ALL=C
 if [ ! -x /usr/sbin/cupsd ] || [ ! -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
     apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq cups printer-driver-cups-pdf >/dev/null
 fi
