@@ -19,7 +19,13 @@ Namespace cls共通
             ClientSize = New Size(280, 90)
             Controls.AddRange(New Control() {lblMsg, txtPassWord, btnOK})
             AcceptButton = btnOK
-            AddHandler txtPassWord.TextChanged, Sub() mintPassWord = CInt(Val(txtPassWord.Text))
+            AddHandler txtPassWord.TextChanged, Sub()
+                                                    Try
+                                                        mintPassWord = CInt(Val(txtPassWord.Text))
+                                                    Catch ex As OverflowException
+                                                        mintPassWord = Integer.MinValue ' no Integer: a number that matches no password
+                                                    End Try
+                                                End Sub
         End Sub
 
         Protected Overrides Sub OnShown(e As EventArgs)

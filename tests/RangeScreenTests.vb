@@ -50,14 +50,14 @@ Public Class RangeScreenTests
 
     Private Shared Sub PasswordScript()
         Dim scr = Run.Screen()
-        For Each strPassWord As String In {"4321", "1234"}
+        For Each strPassWord As String In {"4321", "123456789012", "1234"}
             Run.Key(scr, 17)
             Dim frm = Run.WaitForm(Of cls共通.mFrmPassWord)()
             Run.Ui(frm, Sub()
                             frm.txtPassWord.Text = strPassWord
                             frm.btnOK.PerformClick()
                         End Sub)
-            If strPassWord = "4321" Then
+            If strPassWord <> "1234" Then
                 Assert.Equal("パスワードが違います。処理を終了します。", Run.MsgBoxText())
                 Run.Message(scr)
                 Assert.Empty(Application.OpenForms.OfType(Of MT2201.FrmMT2201_設定))
