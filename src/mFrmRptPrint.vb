@@ -74,8 +74,9 @@ Public Class mFrmRptPrint
                     End If
                 End If
 
-                ' Load keeps running after Close, so the log line is still written.
-                Me.Close()
+                ' Under Mono a Close is refused while another modal form is active; a dialog result
+                ' ends ShowDialog all the same. Load keeps running, so the log line is still written.
+                Me.DialogResult = DialogResult.Cancel
                 gobjCommDB.psbログ出力("mFrmRptPrint," & Replace(Replace(gHeaderTitle, ChrW(&H3000), ""), " ", "") & _
                                                           "即印字 " & _
                                                           ",文書管理連番 :" & Format(gobjCommDB.mintPrintSEQ_999, "00000000") & _
@@ -87,7 +88,7 @@ Public Class mFrmRptPrint
                 Viewer1.Document = mrpt.Document
                 mrpt.Run()
                 PdfExport1.Export(mrpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.Cancel
                 gobjCommDB.psbログ出力("mFrmRptPrint," & Replace(Replace(gHeaderTitle, ChrW(&H3000), ""), " ", "") & _
                                                           "ＰＤＦ " & _
                                                           ",文書管理連番 :" & Format(gobjCommDB.mintPrintSEQ_999, "00000000") & _

@@ -143,7 +143,8 @@ Namespace Frm集計明細
                     adp.Fill(gudtOutTable_1)
                 End Using
             End Using
-            BeginInvoke(New MethodInvoker(AddressOf Close))
+            ' DialogResult ends ShowDialog; under Mono a Close is refused while another modal form is active.
+            BeginInvoke(New MethodInvoker(Sub() DialogResult = DialogResult.OK))
         End Sub
 
     End Class

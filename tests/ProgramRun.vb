@@ -36,6 +36,7 @@ Public Class Run
         thr.SetApartmentState(ApartmentState.STA)
         thr.Start()
         Dim blnEnded As Boolean = thr.Join(intSeconds * 1000)
+        Shell("xdotool windowfocus 1") ' the keyboard follows the pointer again (PointerRoot) after KeepFocus
         Dim strError As String = CStr(dom.GetData("error"))
         Assert.True(strError Is Nothing, strError)
         Assert.True(blnEnded, "the program did not end")
@@ -102,6 +103,11 @@ Public Class Run
     ''' <summary>Presses function key n (13–24: Shift+F1–F12) on the range screen without waiting.</summary>
     Public Shared Sub Key(ByVal scr As Frmプリント範囲.mFrmプリント範囲, ByVal intKey As Integer)
         scr.BeginInvoke(New MethodInvoker(Sub() scr.CntFP.cntFkey_Down_Chk(intKey)))
+    End Sub
+
+    ''' <summary>Keeps the keyboard focus on the range screen, as a window manager leaves it.</summary>
+    Public Shared Sub KeepFocus(ByVal scr As Frmプリント範囲.mFrmプリント範囲)
+        Shell("xdotool windowfocus " & Ui(scr, Function() scr.Handle.ToInt64))
     End Sub
 
     ''' <summary>Waits until the range screen is idle again and returns its message line.</summary>
