@@ -142,7 +142,7 @@ Public Class Run
         Return strTitle
     End Function
 
-    Private Shared Sub WaitClosed(ByVal frm As Form)
+    Public Shared Sub WaitClosed(ByVal frm As Form)
         Do While frm.Visible AndAlso Not frm.IsDisposed
             Thread.Sleep(100)
         Loop

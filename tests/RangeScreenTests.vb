@@ -39,6 +39,7 @@ Public Class RangeScreenTests
                         frm.txtPassWord.Text = "42"
                         frm.btnOK.PerformClick()
                     End Sub)
+        Run.WaitClosed(frm)
         Assert.Equal("00042", Run.Ui(scr, Function() scr.CntHP.mcntHP_NAME(8)))
         Run.Key(scr, 1)
     End Sub
@@ -136,7 +137,12 @@ Public Class RangeScreenTests
     Public Sub DatabaseDown_ShowsTheMessage_AndEnds()
         Run.Settings(Sub(x) x.Xmlオラクル = "Host=127.0.0.1;Port=1;Database=mt2201;Username=mt2201;Password=mt2201")
         Using prc As Process = Process.Start(New ProcessStartInfo("mono", "MT2201.exe") With {.WorkingDirectory = Run.BinDir, .UseShellExecute = False})
-            Threading.Thread.Sleep(8000)
+            ' Waits for the message box, the program's shown window named MT2201.
+            For i As Integer = 1 To 60
+                Threading.Thread.Sleep(500)
+                If Run.Shell("xdotool search --onlyvisible --name '^MT2201$'") <> "" Then Exit For
+            Next
+            Threading.Thread.Sleep(1000)
             Assert.False(prc.HasExited)
             Dim strWindows As String = Run.Shell("xwininfo -root -tree")
             Assert.DoesNotContain("クラス別売上一覧表", strWindows)
