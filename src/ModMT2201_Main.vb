@@ -388,9 +388,8 @@ Module ModMT2201_Main
         drwFind = gFrmプリント範囲.gdtbTenpo.Rows.Find(objObject)
         If drwFind Is Nothing Then
         Else
-            ' Option Strict is Off, so NM is converted to String at run time. A DBNull in NM
-            ' raises an exception here instead of returning "".
-            gFnc店舗名称取得 = drwFind.Item("NM")
+            ' A store without a name (NM is DBNull) gives "".
+            gFnc店舗名称取得 = drwFind.Item("NM").ToString
         End If
 
     End Function
@@ -415,9 +414,8 @@ Module ModMT2201_Main
         drwFind = gFrmプリント範囲.gdtbClass.Rows.Find(objObject)
         If drwFind Is Nothing Then
         Else
-            ' The run-time String conversion of NM applies here too, so a DBNull name raises an
-            ' exception.
-            gFncクラス名称取得 = drwFind.Item("NM")
+            ' A class without a name gives "" too.
+            gFncクラス名称取得 = drwFind.Item("NM").ToString
         End If
 
     End Function

@@ -159,4 +159,21 @@ Public Class CsvTests
         Run.Key(scr, 1)
     End Sub
 
+    <Fact>
+    Public Sub AStoreAndAClassWithoutAName_AreWrittenWithEmptyNames()
+        Run.Sql("UPDATE TENPO SET NM = NULL WHERE TENPO = 2; UPDATE CLASS SET NM = NULL WHERE CLASS = 20")
+        Try
+            Run.Program(AddressOf NoNameScript)
+        Finally
+            Run.Sql("UPDATE TENPO SET NM = '駅前店' WHERE TENPO = 2; UPDATE CLASS SET NM = '婦人服' WHERE CLASS = 20")
+        End Try
+    End Sub
+
+    Private Shared Sub NoNameScript()
+        Dim scr = Run.Screen()
+        Run.SetDate(scr, Day)
+        Assert.Contains("2,,20,,1,500,100.00,0.00,1,500,100.00,0.00,1,500,100.00,0.00,", Run.Csv(scr))
+        Run.Key(scr, 1)
+    End Sub
+
 End Class
