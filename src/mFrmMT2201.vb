@@ -2520,11 +2520,9 @@ SKIP:
             W_WorkDt = W_WorkDt.AddYears(-1)
 
 
-            ' CStr of the date must come out as year, month and day separated by slashes, with no
-            ' time part. Removing the slashes then leaves an eight-digit yyyyMMdd number for CInt;
-            ' any other short-date format gives a different number or fails to convert.
-            gobj日付管理.mintStartDate = CInt(Replace(CStr(D_WorkDt), "/", ""))
-            gobj日付管理.mintEndDate = CInt(Replace(CStr(W_WorkDt), "/", ""))
+            ' The dates go in as eight-digit yyyyMMdd numbers, whatever the short-date format.
+            gobj日付管理.mintStartDate = CInt(Format(D_WorkDt, "yyyyMMdd"))
+            gobj日付管理.mintEndDate = CInt(Format(W_WorkDt, "yyyyMMdd"))
 
             gobj日付管理.Fnc日付範囲取得()
             gobj日付管理.Fnc年月範囲取得()

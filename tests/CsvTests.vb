@@ -176,4 +176,19 @@ Public Class CsvTests
         Run.Key(scr, 1)
     End Sub
 
+    <Fact>
+    Public Sub AShortDateWithoutLeadingZeros_StillFindsLastYearsFigures()
+        Run.Program(AddressOf ShortDateScript)
+    End Sub
+
+    Private Shared Sub ShortDateScript()
+        Dim scr = Run.Screen()
+        Run.SetDate(scr, Day)
+        Dim cul As New Globalization.CultureInfo("ja-JP")
+        cul.DateTimeFormat.ShortDatePattern = "yyyy/M/d"
+        Threading.Thread.CurrentThread.CurrentCulture = cul ' the key's work runs in this thread's culture
+        Assert.Equal(Lines(0), Run.Csv(scr)(2))
+        Run.Key(scr, 1)
+    End Sub
+
 End Class
