@@ -352,6 +352,8 @@ Public Class mFrmMT2201
 
             ' Blocks until the range dialog closes; the program then ends by closing this form.
             .ShowDialog()
+            ' The operator is taken back however the dialog was closed (F1 or its close box).
+            glngIni担当者 = .glngIni担当者
 
             ' Under Mono a disabled form ignores Close, and a Close inside Shown does not end
             ' Application.Run, so the close is queued, with the form enabled, to run after Shown.

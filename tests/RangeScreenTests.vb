@@ -26,23 +26,34 @@ Public Class RangeScreenTests
     End Sub
 
     <Fact>
-    Public Sub OperatorChange_ShowsInTheHeader_AndF1KeepsItInTheSettings()
+    Public Sub OperatorChange_ShowsInTheHeader_AndF1OrTheCloseBoxKeepsItInTheSettings()
         Run.Program(AddressOf OperatorScript)
         Assert.Equal("00042", Run.ReadSettings().Xml担当者)
+        Run.Program(AddressOf CloseBoxScript)
+        Assert.Equal("00043", Run.ReadSettings().Xml担当者)
     End Sub
 
     Private Shared Sub OperatorScript()
+        Run.Key(NewOperator(42), 1)
+    End Sub
+
+    Private Shared Sub CloseBoxScript()
+        Dim scr = NewOperator(43)
+        Run.Ui(scr, Sub() scr.Close())
+    End Sub
+
+    Private Shared Function NewOperator(ByVal intOperator As Integer) As Frmプリント範囲.mFrmプリント範囲
         Dim scr = Run.Screen()
         Run.Key(scr, 13)
         Dim frm = Run.WaitForm(Of cls共通.mFrmPassWord)()
         Run.Ui(frm, Sub()
-                        frm.txtPassWord.Text = "42"
+                        frm.txtPassWord.Text = CStr(intOperator)
                         frm.btnOK.PerformClick()
                     End Sub)
         Run.WaitClosed(frm)
-        Assert.Equal("00042", Run.Ui(scr, Function() scr.CntHP.mcntHP_NAME(8)))
-        Run.Key(scr, 1)
-    End Sub
+        Assert.Equal(Format(intOperator, "00000"), Run.Ui(scr, Function() scr.CntHP.mcntHP_NAME(8)))
+        Return scr
+    End Function
 
     <Fact>
     Public Sub SettingsKey_RefusesAWrongPassword_AndOpensTheSettingsScreenForTheRightOne()
