@@ -87,7 +87,13 @@ Public Class mFrmRptPrint
                 Dim mrpt As New RptMT2201_Out()
                 Viewer1.Document = mrpt.Document
                 mrpt.Run()
-                PdfExport1.Export(mrpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
+                Try
+                    PdfExport1.Export(mrpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
+                Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is UnauthorizedAccessException
+                    ' A file that cannot be written shows message 23, as a CSV that cannot be written
+                    ' shows its message, instead of ending the program.
+                    If gobjCommDB.FncGET_MSG(23, 23) Then MsgBox(gobjCommDB.mstrMsg_1)
+                End Try
                 Me.DialogResult = DialogResult.Cancel
                 gobjCommDB.psbログ出力("mFrmRptPrint," & Replace(Replace(gHeaderTitle, ChrW(&H3000), ""), " ", "") & _
                                                           "ＰＤＦ " & _

@@ -106,7 +106,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub F7_WritesThePdfFile_OrShowsMessage22WhenCancelled()
+    Public Sub F7_WritesThePdfFile_ShowsMessage23WhenItCannot_OrMessage22WhenCancelled()
         Run.Program(AddressOf PdfScript)
         Assert.Equal("Pages:           2", Run.Shell("pdfinfo " & Path.Combine(Run.TempDir, "r.pdf") & " | grep -E '^Pages:'").Trim)
         Assert.Contains("ＰＤＦ ,文書管理連番 :", Log())
@@ -126,6 +126,9 @@ Public Class ReportTests
         Run.SaveDialog(strFile)
         Run.Message(scr)
         Assert.True(File.Exists(strFile))
+        Run.Key(scr, 7)
+        Run.SaveDialog("/proc/r.pdf")
+        Assert.Equal("ＰＤＦファイルの書出しに失敗しました。", Run.MsgBoxText())
         Run.Key(scr, 7)
         Run.SaveDialog(Nothing)
         Assert.Equal("ファイルが選択されなかったか、書出しに失敗しました。", Run.Message(scr))
