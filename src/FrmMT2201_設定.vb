@@ -28,21 +28,21 @@ Public Class FrmMT2201_設定
         'F1
         CntFP.mcntFPintF_FUNC(F終了) = True
         CntFP.mcntFPstrL_NAME(F終了) = "F" & F終了 'キー名
-        CntFP.mcntFPstrB_NAME(F終了) = "終了"     '动作名
+        CntFP.mcntFPstrB_NAME(F終了) = "終了"     '動作名
         CntFP.mcntFPcolBColor(F終了) = System.Drawing.Color.LightCoral '動作キーの背景色
         CntFP.mcntFPcolFColor(F終了) = System.Drawing.Color.Black      '動作キーの文字色
 
         'F3
         CntFP.mcntFPintF_FUNC(F中止) = True   '表示・未表示
         CntFP.mcntFPstrL_NAME(F中止) = "F" & F中止  'キー名
-        CntFP.mcntFPstrB_NAME(F中止) = "中止"       '动作名
+        CntFP.mcntFPstrB_NAME(F中止) = "中止"       '動作名
         CntFP.mcntFPcolBColor(F中止) = System.Drawing.Color.LightPink ' 動作キーの背景色
         CntFP.mcntFPcolFColor(F中止) = System.Drawing.Color.Red       '動作キーの文字色
 
         'F12
         CntFP.mcntFPintF_FUNC(F実行) = True   '表示・未表示
         CntFP.mcntFPstrL_NAME(F実行) = "F" & F実行  'キー名
-        CntFP.mcntFPstrB_NAME(F実行) = "実行"       '动作名
+        CntFP.mcntFPstrB_NAME(F実行) = "実行"       '動作名
         CntFP.mcntFPcolBColor(F実行) = System.Drawing.Color.WhiteSmoke      ' 動作キーの背景色
         CntFP.mcntFPcolFColor(F実行) = System.Drawing.Color.DarkGreen      ' 動作キーの文字色
 
