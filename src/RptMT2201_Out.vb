@@ -416,7 +416,7 @@ Partial Public Class RptMT2201_Out
         Call Sub検索条件設定(dtbtitle, intMax)
         dtbtitle = Nothing
 
-        intI = 2
+        intI = C_ラジオ2
         ' Radio group 2 fills lbl11 and group 1 fills lbl12. A label is shown only when its
         ' group's flag is 1. A type outside 1 to 8 leaves the label visible with the text it got
         ' from the layout.
@@ -450,7 +450,7 @@ Partial Public Class RptMT2201_Out
             End Select
         End If
 
-        intI = 1
+        intI = C_ラジオ1
         If ModMT2201_Main.gudtラジオボックス項目Data(intI).mintFlag = 1 Then
             lbl12.Visible = True
             Select Case ModMT2201_Main.gintRbn1_Type
@@ -481,7 +481,7 @@ Partial Public Class RptMT2201_Out
             End Select
         End If
 
-        intI = 3
+        intI = C_ラジオ3
         If ModMT2201_Main.gudtラジオボックス項目Data(intI).mintFlag = 1 Then
             lbl13.Visible = True
             Select Case ModMT2201_Main.gintRbn3_Type
@@ -513,7 +513,7 @@ Partial Public Class RptMT2201_Out
         End If
 
         'ヘッダー
-        intI = 1
+        intI = C_ヘッダー1
         lblH1.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1
         lblH2.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2
         lblH3.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3
@@ -525,8 +525,8 @@ Partial Public Class RptMT2201_Out
         lblH6.Text = Format(ModMT2201_Main.gobj日付管理.mintStart月日付, "0000/00/00") + "-" _
                         + Format(ModMT2201_Main.gobj日付管理.mintEnd月日付, "0000/00/00")
         ' The 7th and 8th headings come from entry 3; all the others come from entry 1.
-        lblH7.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(3).mstrHeaderNm1
-        lblH8.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(3).mstrHeaderNm2
+        lblH7.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(C_ヘッダー3).mstrHeaderNm1
+        lblH8.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(C_ヘッダー3).mstrHeaderNm2
         lblH9.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9
         lblH10.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10
         lblH11.Text = ModMT2201_Main.gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11
@@ -570,7 +570,7 @@ Partial Public Class RptMT2201_Out
         For intI = 1 To 23
             With ModMT2201_Main.gFrmプリント範囲
                 Select Case intI
-                    Case 1 '   (1)店舗、変換(2)店舗選択の場合
+                    Case C_店舗 '   (1)店舗、変換(2)店舗選択の場合
                         If .gudt項目Data(intI).mintFlag = 1 Or _
                             ModMT2201_Main.gintIni処理店舗 <> 99999 Then
                             intJ = intJ + 1
@@ -602,7 +602,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 2   '   開催年月(2)年選択の場合
+                    Case C_年月   '   開催年月(2)年選択の場合
                         ' This item depends on whether lbl年月 is visible on the form, not on its
                         ' flag.
                         If ModMT2201_Main.gFrmプリント範囲.lbl年月.Visible = True Then
@@ -616,7 +616,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 3   '   日付(2)日付選択の場合
+                    Case C_日付   '   日付(2)日付選択の場合
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -631,7 +631,7 @@ Partial Public Class RptMT2201_Out
                             End If
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
-                    Case 4   '   大分類
+                    Case C_大分   '   大分類
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -642,7 +642,7 @@ Partial Public Class RptMT2201_Out
                             dtrTitle.Item("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
-                    Case 5
+                    Case C_分類
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -653,7 +653,7 @@ Partial Public Class RptMT2201_Out
                             dtrTitle.Item("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
-                    Case 6
+                    Case C_部門
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -675,7 +675,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 7
+                    Case C_仕入先
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -697,7 +697,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 8
+                    Case C_メーカー
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -719,7 +719,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 9
+                    Case C_商品
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -731,7 +731,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 10
+                    Case C_得意先
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -743,7 +743,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 11
+                    Case C_担当者
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -755,7 +755,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 12
+                    Case C_クラス
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -767,7 +767,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 13
+                    Case C_委託
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -779,7 +779,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 14
+                    Case C_レポート
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -790,7 +790,7 @@ Partial Public Class RptMT2201_Out
                             dtrTitle.Item("TOFLAG") = .gudt項目Data(intI).mintToTxtFlag
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
-                    Case 15
+                    Case C_レジ
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -802,7 +802,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 16
+                    Case C_品番
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -814,7 +814,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 17
+                    Case C_カラー
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -826,7 +826,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 18
+                    Case C_サイズ
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -838,7 +838,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 19
+                    Case C_季節
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -860,7 +860,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 20
+                    Case C_年月日
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -872,7 +872,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 21
+                    Case C_年月日２
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -884,7 +884,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 22
+                    Case C_年月日３
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow
@@ -896,7 +896,7 @@ Partial Public Class RptMT2201_Out
                             dtbTitle.Rows.Add(dtrTitle)
                         End If
 
-                    Case 23
+                    Case C_年月日４
                         If .gudt項目Data(intI).mintFlag = 1 Then
                             intJ = intJ + 1
                             dtrTitle = dtbTitle.NewRow

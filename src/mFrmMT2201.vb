@@ -251,41 +251,41 @@ Public Class mFrmMT2201
             .CntFP.mcntFP_Init()
 
             .CntFP.mcntFPintF_FUNC(0) = True
-            .CntFP.mcntFPintF_FUNC(1) = True
-            .CntFP.mcntFPstrL_NAME(1) = "F1"
-            .CntFP.mcntFPstrB_NAME(1) = "終了"
-            .CntFP.mcntFPcolBColor(1) = Color.LightCoral
-            .CntFP.mcntFPcolFColor(1) = Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F終了) = True
+            .CntFP.mcntFPstrL_NAME(C_F終了) = "F1"
+            .CntFP.mcntFPstrB_NAME(C_F終了) = "終了"
+            .CntFP.mcntFPcolBColor(C_F終了) = Color.LightCoral
+            .CntFP.mcntFPcolFColor(C_F終了) = Color.Black
 
-            .CntFP.mcntFPintF_FUNC(3) = False
-            .CntFP.mcntFPstrL_NAME(3) = "F3"
-            .CntFP.mcntFPstrB_NAME(3) = "中止"
-            .CntFP.mcntFPcolBColor(3) = Color.LightPink
-            .CntFP.mcntFPcolFColor(3) = Color.Red
+            .CntFP.mcntFPintF_FUNC(C_F中止) = False
+            .CntFP.mcntFPstrL_NAME(C_F中止) = "F3"
+            .CntFP.mcntFPstrB_NAME(C_F中止) = "中止"
+            .CntFP.mcntFPcolBColor(C_F中止) = Color.LightPink
+            .CntFP.mcntFPcolFColor(C_F中止) = Color.Red
 
-            .CntFP.mcntFPintF_FUNC(5) = True
-            .CntFP.mcntFPstrL_NAME(5) = "F5"
-            .CntFP.mcntFPstrB_NAME(5) = "表示"
-            .CntFP.mcntFPcolBColor(5) = gcolB表示
-            .CntFP.mcntFPcolFColor(5) = gcolF表示
+            .CntFP.mcntFPintF_FUNC(C_F印刷) = True
+            .CntFP.mcntFPstrL_NAME(C_F印刷) = "F5"
+            .CntFP.mcntFPstrB_NAME(C_F印刷) = "表示"
+            .CntFP.mcntFPcolBColor(C_F印刷) = gcolB表示
+            .CntFP.mcntFPcolFColor(C_F印刷) = gcolF表示
 
-            .CntFP.mcntFPintF_FUNC(6) = True
-            .CntFP.mcntFPstrL_NAME(6) = "F6"
-            .CntFP.mcntFPstrB_NAME(6) = "即印字"
-            .CntFP.mcntFPcolBColor(6) = gcolB即印字
-            .CntFP.mcntFPcolFColor(6) = gcolF即印字
+            .CntFP.mcntFPintF_FUNC(C_F即印刷) = True
+            .CntFP.mcntFPstrL_NAME(C_F即印刷) = "F6"
+            .CntFP.mcntFPstrB_NAME(C_F即印刷) = "即印字"
+            .CntFP.mcntFPcolBColor(C_F即印刷) = gcolB即印字
+            .CntFP.mcntFPcolFColor(C_F即印刷) = gcolF即印字
 
-            .CntFP.mcntFPintF_FUNC(7) = True
-            .CntFP.mcntFPstrL_NAME(7) = "F7"
-            .CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-            .CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ
-            .CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ
+            .CntFP.mcntFPintF_FUNC(C_FＰＤＦ) = True
+            .CntFP.mcntFPstrL_NAME(C_FＰＤＦ) = "F7"
+            .CntFP.mcntFPstrB_NAME(C_FＰＤＦ) = "ＰＤＦ"
+            .CntFP.mcntFPcolBColor(C_FＰＤＦ) = gcolBＰＤＦ
+            .CntFP.mcntFPcolFColor(C_FＰＤＦ) = gcolFＰＤＦ
 
-            .CntFP.mcntFPintF_FUNC(8) = True
-            .CntFP.mcntFPstrL_NAME(8) = "F8"
-            .CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-            .CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ
-            .CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ
+            .CntFP.mcntFPintF_FUNC(C_FＣＳＶ) = True
+            .CntFP.mcntFPstrL_NAME(C_FＣＳＶ) = "F8"
+            .CntFP.mcntFPstrB_NAME(C_FＣＳＶ) = "ＣＳＶ"
+            .CntFP.mcntFPcolBColor(C_FＣＳＶ) = gcolBＣＳＶ
+            .CntFP.mcntFPcolFColor(C_FＣＳＶ) = gcolFＣＳＶ
 
             .CntFP.mcntFPintF_FUNC(9) = False
             .CntFP.mcntFPstrL_NAME(9) = "F9"
@@ -293,23 +293,23 @@ Public Class mFrmMT2201
             .CntFP.mcntFPcolBColor(9) = gcolBＣＳＶ
             .CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ
 
-            .CntFP.mcntFPintF_FUNC(12) = False
-            .CntFP.mcntFPstrL_NAME(12) = "F12"
-            .CntFP.mcntFPstrB_NAME(12) = "実行"
-            .CntFP.mcntFPcolBColor(12) = Color.White
-            .CntFP.mcntFPcolFColor(12) = Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F実行) = False
+            .CntFP.mcntFPstrL_NAME(C_F実行) = "F12"
+            .CntFP.mcntFPstrB_NAME(C_F実行) = "実行"
+            .CntFP.mcntFPcolBColor(C_F実行) = Color.White
+            .CntFP.mcntFPcolFColor(C_F実行) = Color.Black
 
-            .CntFP.mcntFPintF_FUNC(13) = False '担当者
-            .CntFP.mcntFPstrL_NAME(13) = "F1 "
-            .CntFP.mcntFPstrB_NAME(13) = "担当者"
-            .CntFP.mcntFPcolBColor(13) = Color.LightGray
-            .CntFP.mcntFPcolFColor(13) = Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F担当) = False '担当者
+            .CntFP.mcntFPstrL_NAME(C_F担当) = "F1 "
+            .CntFP.mcntFPstrB_NAME(C_F担当) = "担当者"
+            .CntFP.mcntFPcolBColor(C_F担当) = Color.LightGray
+            .CntFP.mcntFPcolFColor(C_F担当) = Color.Black
 
-            .CntFP.mcntFPintF_FUNC(17) = False
-            .CntFP.mcntFPstrL_NAME(17) = "F5 "
-            .CntFP.mcntFPstrB_NAME(17) = "設定"
-            .CntFP.mcntFPcolBColor(17) = Color.LightGray
-            .CntFP.mcntFPcolFColor(17) = Color.Black
+            .CntFP.mcntFPintF_FUNC(C_F設定) = False
+            .CntFP.mcntFPstrL_NAME(C_F設定) = "F5 "
+            .CntFP.mcntFPstrB_NAME(C_F設定) = "設定"
+            .CntFP.mcntFPcolBColor(C_F設定) = Color.LightGray
+            .CntFP.mcntFPcolFColor(C_F設定) = Color.Black
 
             Dim i As Integer
             ' Copies the enable flags into the dialog. The assignments after this loop take
@@ -325,15 +325,15 @@ Public Class mFrmMT2201
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
             .CntHP.mcntHP_Disp()
 
-            .Fkey(1) = True
-            .Fkey(3) = True
-            .Fkey(5) = True
-            .Fkey(6) = True
-            .Fkey(7) = True
-            .Fkey(8) = True
-            .Fkey(12) = False
-            .Fkey(13) = True
-            .Fkey(17) = True
+            .Fkey(C_F終了) = True
+            .Fkey(C_F中止) = True
+            .Fkey(C_F印刷) = True
+            .Fkey(C_F即印刷) = True
+            .Fkey(C_FＰＤＦ) = True
+            .Fkey(C_FＣＳＶ) = True
+            .Fkey(C_F実行) = False
+            .Fkey(C_F担当) = True
+            .Fkey(C_F設定) = True
 
             .subFkey_Function()
 
@@ -343,11 +343,11 @@ Public Class mFrmMT2201
             ' In all-store mode both 個別店舗 and 店舗合計 start checked; otherwise only 個別店舗 does. These
             ' are set before ShowDialog so the dialog opens with them.
             If gintIni処理店舗 = 99999 Then
-                .gudtチェックボックス項目Data(1).mblnchkNm1_Chk = True
-                .gudtチェックボックス項目Data(1).mblnchkNm2_Chk = True
+                .gudtチェックボックス項目Data(C_チェック1).mblnchkNm1_Chk = True
+                .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = True
             Else
-                .gudtチェックボックス項目Data(1).mblnchkNm1_Chk = True
-                .gudtチェックボックス項目Data(1).mblnchkNm2_Chk = False
+                .gudtチェックボックス項目Data(C_チェック1).mblnchkNm1_Chk = True
+                .gudtチェックボックス項目Data(C_チェック1).mblnchkNm2_Chk = False
             End If
 
             ' Blocks until the range dialog closes; the program then ends by closing this form.
@@ -606,72 +606,72 @@ Public Class mFrmMT2201
         strData = Split(mXml画面定義.Xmlタイトル, ",")
         sub各項目定義変換処理(strData, 0)
         strData = Split(mXml画面定義.Xml店舗, ",")
-        sub各項目定義変換処理(strData, 1)
+        sub各項目定義変換処理(strData, C_店舗)
         strData = Split(mXml画面定義.Xml年月, ",")
-        sub各項目定義変換処理(strData, 2)
+        sub各項目定義変換処理(strData, C_年月)
         strData = Split(mXml画面定義.Xml日付, ",")
-        sub各項目定義変換処理(strData, 3)
+        sub各項目定義変換処理(strData, C_日付)
         strData = Split(mXml画面定義.Xml大分類, ",")
-        sub各項目定義変換処理(strData, 4)
+        sub各項目定義変換処理(strData, C_大分)
         strData = Split(mXml画面定義.Xml分類, ",")
-        sub各項目定義変換処理(strData, 5)
+        sub各項目定義変換処理(strData, C_分類)
         strData = Split(mXml画面定義.Xml部門, ",")
-        sub各項目定義変換処理(strData, 6)
+        sub各項目定義変換処理(strData, C_部門)
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        sub各項目定義変換処理(strData, 7)
+        sub各項目定義変換処理(strData, C_仕入先)
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        sub各項目定義変換処理(strData, 8)
+        sub各項目定義変換処理(strData, C_メーカー)
         strData = Split(mXml画面定義.Xml商品, ",")
-        sub各項目定義変換処理(strData, 9)
+        sub各項目定義変換処理(strData, C_商品)
         strData = Split(mXml画面定義.Xml得意先, ",")
-        sub各項目定義変換処理(strData, 10)
+        sub各項目定義変換処理(strData, C_得意先)
         strData = Split(mXml画面定義.Xml担当者, ",")
-        sub各項目定義変換処理(strData, 11)
+        sub各項目定義変換処理(strData, C_担当者)
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        sub各項目定義変換処理(strData, 12)
+        sub各項目定義変換処理(strData, C_クラス)
         strData = Split(mXml画面定義.Xml委託, ",")
-        sub各項目定義変換処理(strData, 13)
+        sub各項目定義変換処理(strData, C_委託)
         strData = Split(mXml画面定義.Xmlレポート, ",")
-        sub各項目定義変換処理(strData, 14)
+        sub各項目定義変換処理(strData, C_レポート)
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        sub各項目定義変換処理(strData, 15)
+        sub各項目定義変換処理(strData, C_レジ)
         strData = Split(mXml画面定義.Xml品番, ",")
-        sub各項目定義変換処理(strData, 16)
+        sub各項目定義変換処理(strData, C_品番)
         strData = Split(mXml画面定義.Xmlカラー, ",")
-        sub各項目定義変換処理(strData, 17)
+        sub各項目定義変換処理(strData, C_カラー)
         strData = Split(mXml画面定義.Xmlサイズ, ",")
-        sub各項目定義変換処理(strData, 18)
+        sub各項目定義変換処理(strData, C_サイズ)
         strData = Split(mXml画面定義.Xml季節, ",")
-        sub各項目定義変換処理(strData, 19)
+        sub各項目定義変換処理(strData, C_季節)
         strData = Split(mXml画面定義.Xml年月日, ",")
-        sub各項目定義変換処理(strData, 20)
+        sub各項目定義変換処理(strData, C_年月日)
         strData = Split(mXml画面定義.Xml年月日２, ",")
-        sub各項目定義変換処理(strData, 21)
+        sub各項目定義変換処理(strData, C_年月日２)
         strData = Split(mXml画面定義.Xml年月日３, ",")
-        sub各項目定義変換処理(strData, 22)
+        sub各項目定義変換処理(strData, C_年月日３)
         strData = Split(mXml画面定義.Xml年月日４, ",")
-        sub各項目定義変換処理(strData, 23)
+        sub各項目定義変換処理(strData, C_年月日４)
 
         strData = Split(mXml画面定義.Xmlチェック1, ",")
-        subチェックボックス定義変換処理(strData, 1)
+        subチェックボックス定義変換処理(strData, C_チェック1)
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        subチェックボックス定義変換処理(strData, 2)
+        subチェックボックス定義変換処理(strData, C_チェック2)
 
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        subラジオボックス定義変換処理(strData, 1)
+        subラジオボックス定義変換処理(strData, C_ラジオ1)
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        subラジオボックス定義変換処理(strData, 2)
+        subラジオボックス定義変換処理(strData, C_ラジオ2)
         strData = Split(mXml画面定義.Xmlラジオ3, ",")
-        subラジオボックス定義変換処理(strData, 3)
+        subラジオボックス定義変換処理(strData, C_ラジオ3)
 
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 1)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 2)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 3)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        sub帳票ヘッダー項目定義変換処理(strData, 4)
+        sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         gstrPrinterNm = mXml画面定義.Xmlプリンター
 
@@ -820,7 +820,7 @@ Public Class mFrmMT2201
         Else
             gudt項目Data(intLocal).mintToTxtFlag = 0
         End If
-        If intI = 16 Then
+        If intI = C_品番 Then
             gudt項目Data(intLocal).mstrInitFrom = strData(13)
             gudt項目Data(intLocal).mstrInitTo = strData(14).Trim
         Else
@@ -945,7 +945,7 @@ Public Class mFrmMT2201
             '店舗フリー取得
             If gintIni処理店舗 = 99999 Then
 
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(C_店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
                     .txt年月日From.Focus()
@@ -1695,20 +1695,20 @@ SKIP:
             .CntFP.cntsubFP_Disp(5)
 
             Select Case e
-                Case 17
+                Case C_F設定
                     Dim New_FrmMT2201_設定 As New FrmMT2201_設定
                     New_FrmMT2201_設定.ShowDialog()
                     New_FrmMT2201_設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
 
-                Case 1
+                Case C_F終了
                     ' The operator number is taken back from the dialog before closing, so that
                     ' FormClosed writes it into the settings.
                     glngIni担当者 = .glngIni担当者
                     .Close()
                     Me.Close()
 
-                Case 5 '表示
+                Case C_F印刷 '表示
                     If fnc実行条件チェック() Then
                         If Fncデータ取得実行() Then
 
@@ -1720,7 +1720,7 @@ SKIP:
                         End If
                     End If
 
-                Case 6 '即印字
+                Case C_F即印刷 '即印字
                     If fnc実行条件チェック() Then
                         If Fncデータ取得実行() Then
 
@@ -1747,7 +1747,7 @@ SKIP:
                         End If
                     End If
 
-                Case 7  'ＰＤＦ
+                Case C_FＰＤＦ  'ＰＤＦ
                     If fnc実行条件チェック() Then
                         If Fncデータ取得実行() Then
                             'ＰＤＦ出力
@@ -1775,7 +1775,7 @@ SKIP:
                         End If
                     End If
 
-                Case 8 'ＣＳＶ書出
+                Case C_FＣＳＶ 'ＣＳＶ書出
                     If fnc実行条件チェック() Then
                         If Fncデータ取得実行() Then
                             subＣＳＶ書出処理()
@@ -1863,14 +1863,14 @@ SKIP:
             ' 店舗 goes to 3, 12 クラス to 9, 9 商品 to 10, 10 得意先 to 12, 13 委託 to 19, 14 レポート to 15, 15
             ' レジ to 20, 16 品番 to 26, 17 カラー to 27, 18 サイズ to 28, and 19 季節 to 29. Keep both in
             ' step when adding a field.
-            If gudt項目Data(1).mintFlag <> 0 Then '店舗
+            If gudt項目Data(C_店舗).mintFlag <> 0 Then '店舗
 
                 ' In all-store mode (処理店舗 99999), flag 10 or 11 uses the stores picked in the free
                 ' selection. A From of 0 with a To of 99999 or more means every store and sets no
                 ' store filter. Outside all-store mode the filter is always the configured store
                 ' alone.
                 If gintIni処理店舗 = 99999 Then
-                    If gudt項目Data(1).mintFlag = 10 Or gudt項目Data(1).mintFlag = 11 Then '店舗
+                    If gudt項目Data(C_店舗).mintFlag = 10 Or gudt項目Data(C_店舗).mintFlag = 11 Then '店舗
 
                         '全チェック時
                         sub店舗_範囲_To_集計()
@@ -1896,7 +1896,7 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(4).mintFlag = 1 Then '大分類
+            If gudt項目Data(C_大分).mintFlag = 1 Then '大分類
 
                 ' The same rule holds for each range below: a From of 0 with a To at or above the
                 ' field's maximum means no filter. When ToTxtFlag is not 1, only the From box is
@@ -1907,7 +1907,7 @@ SKIP:
 
                     .gPara基本(4).blnWhereFlag = True  '　大分類
 
-                    If gudt項目Data(4).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_大分).mintToTxtFlag = 1 Then
                         .gPara基本(4).lngFrom = CLng(gFrmプリント範囲.txt大分類From.Text)
                         .gPara基本(4).lngTo = CLng(gFrmプリント範囲.txt大分類To.Text)
                     Else
@@ -1918,7 +1918,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(5).mintFlag = 1 Then '分類
+            If gudt項目Data(C_分類).mintFlag = 1 Then '分類
 
                 If CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999 Then
 
@@ -1926,7 +1926,7 @@ SKIP:
 
                     .gPara基本(5).blnWhereFlag = True  '　分類
 
-                    If gudt項目Data(5).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_分類).mintToTxtFlag = 1 Then
                         .gPara基本(5).lngFrom = CLng(gFrmプリント範囲.txt分類From.Text)
                         .gPara基本(5).lngTo = CLng(gFrmプリント範囲.txt分類To.Text)
                     Else
@@ -1938,9 +1938,9 @@ SKIP:
             End If
 
 
-            If gudt項目Data(6).mintFlag <> 0 Then '部門
+            If gudt項目Data(C_部門).mintFlag <> 0 Then '部門
 
-                If gudt項目Data(6).mintFlag = 10 Or gudt項目Data(6).mintFlag = 11 Then '部門
+                If gudt項目Data(C_部門).mintFlag = 10 Or gudt項目Data(C_部門).mintFlag = 11 Then '部門
 
                     '自由選択時
                     sub部門_範囲_To_集計()
@@ -1953,7 +1953,7 @@ SKIP:
 
                         .gPara基本(6).blnWhereFlag = True  '　部門
 
-                        If gudt項目Data(6).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_部門).mintToTxtFlag = 1 Then
                             .gPara基本(6).lngFrom = CLng(gFrmプリント範囲.txt部門From.Text)
                             .gPara基本(6).lngTo = CLng(gFrmプリント範囲.txt部門To.Text)
 
@@ -1965,9 +1965,9 @@ SKIP:
                     End If
                 End If
             End If
-            If gudt項目Data(7).mintFlag <> 0 Then '仕入先
+            If gudt項目Data(C_仕入先).mintFlag <> 0 Then '仕入先
 
-                If gudt項目Data(7).mintFlag = 10 Or gudt項目Data(7).mintFlag = 11 Then '仕入
+                If gudt項目Data(C_仕入先).mintFlag = 10 Or gudt項目Data(C_仕入先).mintFlag = 11 Then '仕入
 
                     'フリー選択
                     sub仕入先_範囲_To_集計()
@@ -1979,7 +1979,7 @@ SKIP:
 
                         .gPara基本(7).blnWhereFlag = True  '　仕入先
 
-                        If gudt項目Data(7).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_仕入先).mintToTxtFlag = 1 Then
                             .gPara基本(7).lngFrom = CLng(gFrmプリント範囲.txt仕入先From.Text)
                             .gPara基本(7).lngTo = CLng(gFrmプリント範囲.txt仕入先To.Text)
                         Else
@@ -1989,9 +1989,9 @@ SKIP:
                     End If
                 End If
             End If
-            If gudt項目Data(8).mintFlag <> 0 Then 'メーカー
+            If gudt項目Data(C_メーカー).mintFlag <> 0 Then 'メーカー
 
-                If gudt項目Data(8).mintFlag = 10 Or gudt項目Data(8).mintFlag = 11 Then 'メーカー
+                If gudt項目Data(C_メーカー).mintFlag = 10 Or gudt項目Data(C_メーカー).mintFlag = 11 Then 'メーカー
 
                     'フリー選択
                     subメーカー_範囲_To_集計()
@@ -2003,7 +2003,7 @@ SKIP:
 
                         .gPara基本(8).blnWhereFlag = True  '　メーカー
 
-                        If gudt項目Data(8).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_メーカー).mintToTxtFlag = 1 Then
                             .gPara基本(8).lngFrom = CLng(gFrmプリント範囲.txtメーカーFrom.Text)
                             .gPara基本(8).lngTo = CLng(gFrmプリント範囲.txtメーカーTo.Text)
                         Else
@@ -2016,7 +2016,7 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(12).mintFlag = 1 Then 'クラス
+            If gudt項目Data(C_クラス).mintFlag = 1 Then 'クラス
 
                 If CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0 And CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999 Then
 
@@ -2024,7 +2024,7 @@ SKIP:
 
                     .gPara基本(9).blnWhereFlag = True  '　クラス
 
-                    If gudt項目Data(12).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_クラス).mintToTxtFlag = 1 Then
                         .gPara基本(9).lngFrom = CLng(gFrmプリント範囲.txtクラスFrom.Text)
                         .gPara基本(9).lngTo = CLng(gFrmプリント範囲.txtクラスTo.Text)
                     Else
@@ -2034,7 +2034,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(9).mintFlag <> 0 Then '商品
+            If gudt項目Data(C_商品).mintFlag <> 0 Then '商品
 
                 If CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999 Then
 
@@ -2042,7 +2042,7 @@ SKIP:
 
                     .gPara基本(10).blnWhereFlag = True  '　商品
 
-                    If gudt項目Data(9).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_商品).mintToTxtFlag = 1 Then
                         .gPara基本(10).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
                         .gPara基本(10).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
                     Else
@@ -2052,7 +2052,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(11).mintFlag = 1 Then '担当者
+            If gudt項目Data(C_担当者).mintFlag = 1 Then '担当者
 
                 If CLng(gFrmプリント範囲.txt担当者From.Text) = 0 And CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999 Then
 
@@ -2060,7 +2060,7 @@ SKIP:
 
                     .gPara基本(11).blnWhereFlag = True  '　担当者
 
-                    If gudt項目Data(11).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_担当者).mintToTxtFlag = 1 Then
                         .gPara基本(11).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
                         .gPara基本(11).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
                     Else
@@ -2071,7 +2071,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(10).mintFlag = 1 Then '得意先
+            If gudt項目Data(C_得意先).mintFlag = 1 Then '得意先
 
                 If CLng(gFrmプリント範囲.txt得意先From.Text) = 0 And CLng(gFrmプリント範囲.txt得意先To.Text) >= 9999999999999 Then
 
@@ -2079,7 +2079,7 @@ SKIP:
 
                     .gPara基本(12).blnWhereFlag = True  '　得意先
 
-                    If gudt項目Data(10).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_得意先).mintToTxtFlag = 1 Then
                         .gPara基本(12).lngFrom = CLng(gFrmプリント範囲.txt得意先From.Text)
                         .gPara基本(12).lngTo = CLng(gFrmプリント範囲.txt得意先To.Text)
                     Else
@@ -2089,7 +2089,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(13).mintFlag = 1 Then '委託
+            If gudt項目Data(C_委託).mintFlag = 1 Then '委託
 
                 ' Here the upper value must equal 999999999 exactly to count as no filter.
                 If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) = 999999999 Then
@@ -2098,7 +2098,7 @@ SKIP:
 
                     .gPara基本(19).blnWhereFlag = True  '　委託
 
-                    If gudt項目Data(13).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_委託).mintToTxtFlag = 1 Then
                         .gPara基本(19).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
                         .gPara基本(19).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
@@ -2108,7 +2108,7 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(14).mintFlag = 1 Then 'レポート
+            If gudt項目Data(C_レポート).mintFlag = 1 Then 'レポート
 
                 If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999 Then
 
@@ -2116,7 +2116,7 @@ SKIP:
 
                     .gPara基本(15).blnWhereFlag = True  '　レポート
 
-                    If gudt項目Data(14).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_レポート).mintToTxtFlag = 1 Then
                         .gPara基本(15).lngFrom = CLng(gFrmプリント範囲.txtレポートFrom.Text)
                         .gPara基本(15).lngTo = CLng(gFrmプリント範囲.txtレポートTo.Text)
                     Else
@@ -2126,7 +2126,7 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(15).mintFlag = 1 Then 'レジ
+            If gudt項目Data(C_レジ).mintFlag = 1 Then 'レジ
 
                 If CLng(gFrmプリント範囲.txtレジFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレジTo.Text) >= 9999 Then
 
@@ -2134,7 +2134,7 @@ SKIP:
 
                     .gPara基本(20).blnWhereFlag = True  '　レジ
 
-                    If gudt項目Data(15).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_レジ).mintToTxtFlag = 1 Then
                         .gPara基本(20).lngFrom = CLng(gFrmプリント範囲.txtレジFrom.Text)
                         .gPara基本(20).lngTo = CLng(gFrmプリント範囲.txtレジTo.Text)
                     Else
@@ -2145,7 +2145,7 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(16).mintFlag = 1 Then '品番
+            If gudt項目Data(C_品番).mintFlag = 1 Then '品番
 
                 ' 品番 is compared as text. A blank From with a To at or above fifteen z's means no
                 ' filter. The bounds go into gstrHINBANFrom and gstrHINBANTo, not into lngFrom and
@@ -2156,7 +2156,7 @@ SKIP:
 
                     .gPara基本(26).blnWhereFlag = True  '　品番
 
-                    If gudt項目Data(16).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_品番).mintToTxtFlag = 1 Then
 
                         .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                         .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
@@ -2170,7 +2170,7 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(17).mintFlag = 1 Then 'カラー
+            If gudt項目Data(C_カラー).mintFlag = 1 Then 'カラー
 
                 If CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999 Then
 
@@ -2178,7 +2178,7 @@ SKIP:
 
                     .gPara基本(27).blnWhereFlag = True  'カラー
 
-                    If gudt項目Data(17).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_カラー).mintToTxtFlag = 1 Then
                         .gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
                         .gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
                     Else
@@ -2189,13 +2189,13 @@ SKIP:
 
                 End If
             End If
-            If gudt項目Data(18).mintFlag = 1 Then 'サイズ
+            If gudt項目Data(C_サイズ).mintFlag = 1 Then 'サイズ
                 If CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999 Then
 
                 Else
 
                     .gPara基本(28).blnWhereFlag = True  'サイズ
-                    If gudt項目Data(18).mintToTxtFlag = 1 Then
+                    If gudt項目Data(C_サイズ).mintToTxtFlag = 1 Then
 
                         .gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
                         .gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
@@ -2209,9 +2209,9 @@ SKIP:
                 End If
             End If
 
-            If gudt項目Data(19).mintFlag <> 0 Then '季節
+            If gudt項目Data(C_季節).mintFlag <> 0 Then '季節
 
-                If gudt項目Data(19).mintFlag = 10 Or gudt項目Data(19).mintFlag = 11 Then '季節
+                If gudt項目Data(C_季節).mintFlag = 10 Or gudt項目Data(C_季節).mintFlag = 11 Then '季節
 
                     '自由選択
                     sub季節_範囲_To_集計()
@@ -2222,7 +2222,7 @@ SKIP:
 
                         .gPara基本(29).blnWhereFlag = True  '　季節
 
-                        If gudt項目Data(19).mintToTxtFlag = 1 Then
+                        If gudt項目Data(C_季節).mintToTxtFlag = 1 Then
                             .gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                             .gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                         Else
