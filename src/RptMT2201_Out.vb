@@ -109,14 +109,10 @@ Partial Public Class RptMT2201_Out
     ''' Binds one gdtbMain row per call, in table order, and updates the progress display.
     ''' </summary>
     Private Sub RptMT2201_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        '列数を格納
-        Dim intColumCount As Integer =ModMT2201_Main.gdtbMain.Columns.Count
-        Dim intColum As Integer
         Dim objKey(0) As Object
         Dim drTenpoHit As DataRow
 
 
-        intColum = 0
 
         ' The store key comes from text already on the group header and footer controls, not
         ' from the row being fetched. GrpFTENPO_Format later uses this key to look up the
@@ -266,13 +262,12 @@ Partial Public Class RptMT2201_Out
                                 + Me.lblH_TENPO_NM.Text + "\" _
                                 + "(クラス：" + Me.txtCLASS_CD.Text + ")" _
                                 + Me.txtCLASS_NM.Text)
-        Dim intCol As Color
-        ' Even counts get Gainsboro and odd counts get the default Color value, Color.Empty, so
+        ' Even counts get Gainsboro and odd counts get Color.Empty, the default, so
         ' rows alternate starting with a shaded one.
         If i Mod 2 = 0 Then
             Me.Detail.BackColor = Color.Gainsboro
         Else
-            Me.Detail.BackColor = intCol
+            Me.Detail.BackColor = Color.Empty
         End If
 
         i += 1

@@ -1075,7 +1075,6 @@ Public Class mFrmMT2201
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim strFileName_Dat As String
         Dim intStatus_Dat As Integer
 
         With gobjCommDB
@@ -1101,7 +1100,6 @@ Public Class mFrmMT2201
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileName_Dat = gobjCommDB.mstrCSV_Write_File_Name
         intStatus_Dat = gobjCommDB.mintCSV_Write_Status
 
         Select Case intStatus_Dat
@@ -1229,10 +1227,7 @@ Public Class mFrmMT2201
     ''' </summary>
     Private Function fncCSV_Write_Item() As Boolean
 
-        Dim intＣoＬumns As Integer = gdtbMain.Columns.Count   ' 項目数
         Dim intRow As Integer = 0
-        Dim Sdata() As Object = New Object(0) {}
-        Dim Sdata_Tenpo() As Object = New Object(0) {}
         Dim D_R As DataRow
         Dim strWork_Data As String
         Dim Find_Data() As Object = New Object(0) {}
@@ -1276,10 +1271,10 @@ Public Class mFrmMT2201
             ' gblnAllTenpo was set during the fetch.
             D_R = gdtbTenpoTotal.Rows.Find(Find_Data)
             If D_R Is Nothing Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 If CDec(row("D_URKEI")) = 0 Or CDec(D_R("D_URKEI")) = 0 Then
-                    strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                    strWork_Data = strWork_Data & Format(0, "###0.00") & ","
                 Else
                     strWork_Data = strWork_Data & Format(((CDec(row("D_URKEI")) / CDec(D_R("D_URKEI"))) * 100), "###0.00") & ","
                 End If
@@ -1290,7 +1285,7 @@ Public Class mFrmMT2201
             ' Example: 110,000 against 100,000 gives 110.00. A zero on either side writes 0.00, so
             ' a class with no prior-year sales shows 0.00 rather than a division error.
             If CDec(row("D_URKEI")) = 0 Or CDec(row("ZD_URKEI")) = 0 Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 strWork_Data = strWork_Data & Format(((CDec(row("D_URKEI")) / CDec(row("ZD_URKEI"))) * 100), "###0.00") & ","
             End If
@@ -1305,17 +1300,17 @@ Public Class mFrmMT2201
             Find_Data(0) = row("TENPO")
             D_R = gdtbTenpoTotal.Rows.Find(Find_Data)
             If D_R Is Nothing Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 If CDec(row("W_URKEI")) = 0 Or CDec(D_R("W_URKEI")) = 0 Then
-                    strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                    strWork_Data = strWork_Data & Format(0, "###0.00") & ","
                 Else
                     strWork_Data = strWork_Data & Format(((CDec(row("W_URKEI")) / CDec(D_R("W_URKEI"))) * 100), "###0.00") & ","
                 End If
             End If
 
             If CDec(row("W_URKEI")) = 0 Or CDec(row("ZW_URKEI")) = 0 Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 strWork_Data = strWork_Data & Format(((CDec(row("W_URKEI")) / CDec(row("ZW_URKEI"))) * 100), "###0.00") & ","
             End If
@@ -1328,17 +1323,17 @@ Public Class mFrmMT2201
             Find_Data(0) = row("TENPO")
             D_R = gdtbTenpoTotal.Rows.Find(Find_Data)
             If D_R Is Nothing Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 If CDec(row("M_URKEI")) = 0 Or CDec(D_R("M_URKEI")) = 0 Then
-                    strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                    strWork_Data = strWork_Data & Format(0, "###0.00") & ","
                 Else
                     strWork_Data = strWork_Data & Format(((CDec(row("M_URKEI")) / CDec(D_R("M_URKEI"))) * 100), "###0.00") & ","
                 End If
             End If
 
             If CDec(row("M_URKEI")) = 0 Or CDec(row("ZM_URKEI")) = 0 Then
-                strWork_Data = strWork_Data & Format(CInt(0), "###0.00") & ","
+                strWork_Data = strWork_Data & Format(0, "###0.00") & ","
             Else
                 strWork_Data = strWork_Data & Format(((CDec(row("M_URKEI")) / CDec(row("ZM_URKEI"))) * 100), "###0.00") & ","
             End If
@@ -1728,7 +1723,7 @@ SKIP:
 
                             With gobjCommDB
                                 If .FncGET_MSG(24, 24) Then
-                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -1740,7 +1735,7 @@ SKIP:
 
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) Then
-                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -1753,7 +1748,7 @@ SKIP:
                             'ＰＤＦ出力
                             With gobjCommDB
                                 If .FncGET_MSG(28, 28) Then
-                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
                             gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -1803,7 +1798,7 @@ SKIP:
             If .mblnERR_On Then
                 With gobjCommDB
                     If .FncGET_MSG(17, 17) Then
-                        gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
                 .CntFP.cntsubFP_Disp(5)
@@ -2394,7 +2389,6 @@ SKIP:
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
 
-        Dim strFileName_Dat As String
         Dim intStatus_Dat As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2403,14 +2397,13 @@ SKIP:
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        strFileName_Dat = gobjCommDB.mstrCSV_Write_File_Name
         intStatus_Dat = gobjCommDB.mintCSV_Write_Status
 
         Select Case intStatus_Dat
             Case 0 'ファイル選択指定あり
                 With gobjCommDB
                     If .FncGET_MSG(29, 29) Then
-                        gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
@@ -2418,7 +2411,7 @@ SKIP:
             Case 1 'ファイル選択指定なし
                 With gobjCommDB
                     If .FncGET_MSG(22, 22) Then
-                        gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
@@ -2426,7 +2419,7 @@ SKIP:
             Case 2 '失敗
                 With gobjCommDB
                     If .FncGET_MSG(23, 23) Then
-                        gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
@@ -2434,7 +2427,7 @@ SKIP:
             Case Else
                 With gobjCommDB
                     If .FncGET_MSG(20, 20) Then
-                        gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
@@ -2464,7 +2457,7 @@ SKIP:
             .CntFP.cntsubFP_Disp(6)
             With gobjCommDB
                 If .FncGET_MSG(37, 37) Then
-                    gFrmプリント範囲.CntFP.mcntFPstrMsg = CStr(.mstrMsg_1)
+                    gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
                 gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             End With
