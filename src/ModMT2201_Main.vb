@@ -3,6 +3,10 @@ Option Explicit On
 
 Module ModMT2201_Main
 
+    ''' <summary>
+    ''' 1 to 19 are the header name slots. From 20 on, the slots hold the group keys, page
+    ''' number and total names.
+    ''' </summary>
     Structure 帳票ヘッダー項目
         Dim mstrHeaderNm1 As String '1
         Dim mstrHeaderNm2 As String '2
@@ -12,10 +16,6 @@ Module ModMT2201_Main
         Dim mstrHeaderNm6 As String '6
         Dim mstrHeaderNm7 As String '7
         Dim mstrHeaderNm8 As String '8
-        ''' <summary>
-        ''' 1 to 19 are the header name slots. From 20 on, the slots hold the group keys, page
-        ''' number and total names.
-        ''' </summary>
         Dim mstrHeaderNm9 As String '9
         Dim mstrHeaderNm10 As String '10
         Dim mstrHeaderNm11 As String '11
