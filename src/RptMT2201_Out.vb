@@ -108,7 +108,7 @@ Partial Public Class RptMT2201_Out
     ''' <summary>
     ''' Binds one gdtbMain row per call, in table order, and updates the progress display.
     ''' </summary>
-    Private Sub RptMT2201_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptMT2201_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         Dim objKey(0) As Object
         Dim drTenpoHit As DataRow
 

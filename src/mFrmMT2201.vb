@@ -191,7 +191,7 @@ Public Class mFrmMT2201
 
     End Sub
 
-    Private Sub FrmMT2201_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub mFrmMT2201_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Mono raises Shown even when Load has closed the form.
         If Me.IsDisposed Then Exit Sub
 
